@@ -19,6 +19,10 @@ Public Class Main_Frm
         AddHandler MouseDown, AddressOf Main_Frm_MouseDown
     End Sub
 
+    Private Sub Main_Frm_MouseDown(sender As Object, e As MouseEventArgs)
+        mouseOffset = New Point(-e.X, -e.Y)
+    End Sub
+
     ''' <summary>
     ''' The form has no border, so dragging with the left button moves it. For example, cursor
     ''' (500,300) with offset (-20,-10) puts the form at (480,290).
