@@ -48,16 +48,24 @@ Public Class Main_Frm
         ' InputBox returns an empty string when the user cancels, which ends the application.
         Dim Resultat As Object = InputBox(Message, Titre, Defaut)
 
-        If Resultat Is "" Then
+        If Resultat = "" Then
             Application.Exit()
             Exit Sub
         End If
 
-        Watch(Resultat, "*.*")
+        ' A folder that does not exist is refused by the watcher: say so and end, as Cancel does.
+        Try
+            Watch(Resultat, "*.*")
+        Catch ex As ArgumentException
+            MsgBox(ex.Message, MsgBoxStyle.Critical, Titre)
+            Application.Exit()
+        End Try
     End Sub
 
     Public Sub Watch(ByVal sPath As String, Optional ByVal sFilter As String = "*.*")
         With New FileSystemWatcher(sPath, sFilter)
+            ' Events are raised on the form's thread, which owns the panels and the counters.
+            .SynchronizingObject = Me
             ' Hook up the events
             AddHandler .Changed, AddressOf OnChanged
             AddHandler .Created, AddressOf OnCreated
@@ -169,6 +177,7 @@ Public Class Main_Frm
             ' VerifUpdate with VersionUpdt. Registry errors are ignored.
             regleS = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & NameSoft)
             regleS.SetValue("VerifUpdate", VersionUpdt, Microsoft.Win32.RegistryValueKind.String)
+            regleS.Close()
         Catch ex As Exception
 
         End Try
@@ -184,12 +193,12 @@ Public Class Main_Frm
         Try
             My.Computer.Network.DownloadFile(AdressFihUpdt, FolderTemp & "\" & NameFihUpdtSave)
 
-            Dim sr As New System.IO.StreamReader(FolderTemp & "\" & NameFihUpdtSave, System.Text.Encoding.Default)
+            Using sr As New System.IO.StreamReader(FolderTemp & "\" & NameFihUpdtSave, System.Text.Encoding.Default)
 
-            ' The downloaded text is converted to Integer, so content that is not a number throws
-            ' and falls to the Catch.
-            VerifUpdateWeb = sr.ReadToEnd()
-            sr.Close()
+                ' The downloaded text is converted to Integer, so content that is not a number throws
+                ' and falls to the Catch.
+                VerifUpdateWeb = sr.ReadToEnd()
+            End Using
 
             Dim VerifUpdate As String = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\" & NameSoft, "VerifUpdate", Nothing)
             ' Any difference from the version stored by CreaUpdate, higher or lower, counts as an
@@ -200,7 +209,7 @@ Public Class Main_Frm
         Catch ex As Exception
             ' On a failed download or read, an empty file is left at the path. The next run
             ' deletes it before downloading.
-            IO.File.Create(FolderTemp & "\" & NameFihUpdtSave)
+            IO.File.Create(FolderTemp & "\" & NameFihUpdtSave).Close()
         End Try
     End Sub
 
@@ -215,10 +224,10 @@ Public Class Main_Frm
         Try
             My.Computer.Network.DownloadFile(AdressFihUpdt, FolderTemp & "\" & NameFihUpdtSave)
 
-            Dim sr As New System.IO.StreamReader(FolderTemp & "\" & NameFihUpdtSave, System.Text.Encoding.Default)
+            Using sr As New System.IO.StreamReader(FolderTemp & "\" & NameFihUpdtSave, System.Text.Encoding.Default)
 
-            VerifUpdateWeb = sr.ReadToEnd()
-            sr.Close()
+                VerifUpdateWeb = sr.ReadToEnd()
+            End Using
 
             Dim VerifUpdate As String = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\" & NameSoft, "VerifUpdate", Nothing)
             If (VerifUpdateWeb <> VerifUpdate) Then
@@ -227,7 +236,7 @@ Public Class Main_Frm
                 MsgBox("Aucune mise à jour disponible", MsgBoxStyle.Information, Nothing)
             End If
         Catch ex As Exception
-            IO.File.Create(FolderTemp & "\" & NameFihUpdtSave)
+            IO.File.Create(FolderTemp & "\" & NameFihUpdtSave).Close()
         End Try
     End Sub
 

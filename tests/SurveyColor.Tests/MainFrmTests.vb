@@ -16,6 +16,7 @@ Public Class MainFrmTests
         Dim panels As PictureBox() = {form.picCol_1, form.picCol_2, form.picCol_3, form.picCol_4}
         Dim deadline As Date = Now.AddSeconds(10)
         Do Until Array.TrueForAll(panels, Function(p) p.BackColor = If(p Is lit, Color.White, Color.Black)) OrElse Now > deadline
+            Application.DoEvents()
             Threading.Thread.Sleep(50)
         Loop
         For Each panel As PictureBox In panels
@@ -27,7 +28,10 @@ Public Class MainFrmTests
     Public Sub Watch_LightsOnePanelPerKindOfEvent()
         Dim folder As String = NewFolder()
         Dim sub1 As String = Path.Combine(folder, "sub")
+        Dim paintedFrom As New List(Of Integer)
         Using form As New Main_Frm()
+            Assert.NotEqual(IntPtr.Zero, form.Handle) ' the watcher hands its events to this handle's thread
+            AddHandler form.picCol_1.BackColorChanged, Sub() paintedFrom.Add(Threading.Thread.CurrentThread.ManagedThreadId)
             form.Watch(folder)
             Directory.CreateDirectory(sub1)
             ExpectLit(form, form.picCol_2)
@@ -37,6 +41,33 @@ Public Class MainFrmTests
             ExpectLit(form, form.picCol_4)
             Directory.Delete(sub1 & "2")
             ExpectLit(form, form.picCol_3)
+        End Using
+        ' The panels and counters are only touched on the form's own thread.
+        Assert.All(paintedFrom, Sub(id) Assert.Equal(Threading.Thread.CurrentThread.ManagedThreadId, id))
+    End Sub
+
+    <Fact>
+    Public Sub Start_FolderThatDoesNotExist_SaysSoAndEnds()
+        Environment.SetEnvironmentVariable("temp", NewFolder())
+        Net.WebRequest.DefaultWebProxy = New Net.WebProxy("http://127.0.0.1:8642")
+        Dim dialogs As New List(Of String)
+        Using answer As New Timer With {.Interval = 200}, form As New Main_Frm()
+            ' Answers the folder question with a folder that does not exist, then closes the message.
+            AddHandler answer.Tick, Sub()
+                                        For Each dialog As Form In Application.OpenForms
+                                            If dialog IsNot form Then
+                                                Dim box As TextBox = dialog.Controls.OfType(Of TextBox)().FirstOrDefault()
+                                                If box IsNot Nothing Then box.Text = "/no/such/folder"
+                                                dialogs.Add(If(box Is Nothing, "message ", "question ") & dialog.Text)
+                                                dialog.AcceptButton.PerformClick()
+                                                Exit For
+                                            End If
+                                        Next
+                                    End Sub
+            answer.Start()
+            form.Show()
+            Assert.Equal({"question SurveyColor", "message SurveyColor"}, dialogs)
+            Assert.False(form.Visible)
         End Using
     End Sub
 
@@ -86,6 +117,22 @@ Public Class MainFrmTests
         Dim temp As String = NewFolder()
         Assert.True(CheckUpdate(temp, "http://127.0.0.1:8642"))
         Assert.Equal("0", File.ReadAllText(Path.Combine(temp, "updatSurveyColor.ini")).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheck_NotANumber_LeavesEmptyFileAndGoesOn()
+        Dim temp As String = NewFolder()
+        Dim site As New Net.HttpListener()
+        site.Prefixes.Add("http://*:8643/")
+        site.Start()
+        site.BeginGetContext(Sub(request)
+                                 Dim answer As Net.HttpListenerResponse = site.EndGetContext(request).Response
+                                 answer.OutputStream.Write(Text.Encoding.ASCII.GetBytes("abc"), 0, 3)
+                                 answer.Close()
+                             End Sub, Nothing)
+        Assert.True(CheckUpdate(temp, "http://127.0.0.1:8643"))
+        site.Stop()
+        Assert.Equal(0, New FileInfo(Path.Combine(temp, "updatSurveyColor.ini")).Length)
     End Sub
 
     <Fact>
