@@ -172,12 +172,12 @@ Public Class Main_Frm
 
     Private Sub CreaUpdate()
         Try
-            Dim regleS As Microsoft.Win32.RegistryKey
+            Dim regKey As Microsoft.Win32.RegistryKey
             ' CreateSubKey opens the key if it already exists, so each start overwrites
             ' VerifUpdate with VersionUpdt. Registry errors are ignored.
-            regleS = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & NameSoft)
-            regleS.SetValue("VerifUpdate", VersionUpdt, Microsoft.Win32.RegistryValueKind.String)
-            regleS.Close()
+            regKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\" & NameSoft)
+            regKey.SetValue("VerifUpdate", VersionUpdt, Microsoft.Win32.RegistryValueKind.String)
+            regKey.Close()
         Catch ex As Exception
 
         End Try
