@@ -46,7 +46,7 @@ Public Class Main_Frm
         Dim Titre As String = "SurveyColor"
 
         ' InputBox returns an empty string when the user cancels, which ends the application.
-        Dim Resultat As Object = InputBox(Message, Titre, Defaut)
+        Dim Resultat As String = InputBox(Message, Titre, Defaut)
 
         If Resultat = "" Then
             Application.Exit()
